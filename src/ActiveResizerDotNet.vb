@@ -129,13 +129,14 @@ Public Class ActiveResizerDotNet
         Public widthPercent As Double
         Public originalFontSize As Single
         Public controlTag As String
+        Public scaledFont As Font
     End Structure
     ''' <summary>
-    ''' Keyed by control Name. A second control with the same name, including unnamed ones, makes
-    ''' Add throw; that is only logged and the first entry is kept. Calling Initialize again leaves
-    ''' the first measurements in place.
+    ''' Keyed by the control itself, so controls that share a name, or have none, keep their own
+    ''' entries. Calling Initialize again makes Add throw; that is only logged and the first
+    ''' measurements stay in place.
     ''' </summary>
-    Private ctrlDict As Dictionary(Of String, ControlInfo) = New Dictionary(Of String, ControlInfo)
+    Private ctrlDict As Dictionary(Of Control, ControlInfo) = New Dictionary(Of Control, ControlInfo)
 
     Private Sub InitializeForm(ByVal thisCtrl As Control)
         For Each sbCtrl As Control In thisCtrl.Controls
@@ -158,7 +159,7 @@ Public Class ActiveResizerDotNet
                     cnt.originalWidth = sbCtrl.Width
                     cnt.controlTag = sbCtrl.Tag
 
-                    ctrlDict.Add(cnt.name, cnt)
+                    ctrlDict.Add(sbCtrl, cnt)
                 End If
             Catch ex As System.Exception
                 Debug.Print(ex.Message)
@@ -184,7 +185,7 @@ Public Class ActiveResizerDotNet
                     Dim bKeyFound As Boolean = False
 
                     Try
-                        bKeyFound = ctrlDict.TryGetValue(sbCtrl.Name, cPoint)
+                        bKeyFound = ctrlDict.TryGetValue(sbCtrl, cPoint)
                         If bKeyFound Then
                             ' Tags are matched as case-insensitive substrings, so one tag can
                             ' combine flags such as "ex_top ex_font". A control without a tag is
@@ -219,6 +220,11 @@ Public Class ActiveResizerDotNet
                                     ' the empty Catch leaves the new bounds with the old font.
                                     fRatio = (wRatio + hRatio) / 2
                                     sbCtrl.Font = New Drawing.Font(MyFont.FontFamily, cPoint.originalFontSize * fRatio, MyFont.Style)
+                                    ' The font the last pass made for this control is released once
+                                    ' the control holds the new one.
+                                    If MyFont Is cPoint.scaledFont AndAlso sbCtrl.Font IsNot MyFont Then MyFont.Dispose()
+                                    cPoint.scaledFont = sbCtrl.Font
+                                    ctrlDict(sbCtrl) = cPoint
                                 End If
 
                             End If

@@ -18,12 +18,13 @@ Public Class Resizer
         Public widthPercent As Double
         Public originalFontSize As Single
         Public controlTag As String
+        Public scaledFont As Font
     End Structure
     ''' <summary>
-    ''' Keyed by Name. Duplicate or empty names keep only the first control's entry, and a second
+    ''' Keyed by the control itself, so duplicate or empty names keep their own entries. A second
     ''' Initialize call does not refresh measurements.
     ''' </summary>
-    Private ctrlDict As Dictionary(Of String, ControlInfo) = New Dictionary(Of String, ControlInfo)
+    Private ctrlDict As Dictionary(Of Control, ControlInfo) = New Dictionary(Of Control, ControlInfo)
 
     Public Sub Initialize(ByVal thisCtrl As Control)
         For Each sbCtrl As Control In thisCtrl.Controls
@@ -47,7 +48,7 @@ Public Class Resizer
                     cnt.originalWidth = sbCtrl.Width
                     cnt.controlTag = sbCtrl.Tag
 
-                    ctrlDict.Add(cnt.name, cnt)
+                    ctrlDict.Add(sbCtrl, cnt)
                 End If
             Catch ex As System.Exception
                 Debug.Print(ex.Message)
@@ -74,7 +75,7 @@ Public Class Resizer
                     Dim bKeyFound As Boolean = False
 
                     Try
-                        bKeyFound = ctrlDict.TryGetValue(sbCtrl.Name, cPoint)
+                        bKeyFound = ctrlDict.TryGetValue(sbCtrl, cPoint)
                         If bKeyFound Then
 
                             ' Case-insensitive substring flags. EX_ALL skips every dimension and
@@ -107,6 +108,11 @@ Public Class Resizer
                                     ' 10pt becoming 150x30 gives 15pt.
                                     fRatio = (wRatio + hRatio) / 2
                                     sbCtrl.Font = New Drawing.Font(MyFont.FontFamily, cPoint.originalFontSize * fRatio, MyFont.Style)
+                                    ' The font the last pass made for this control is released once
+                                    ' the control holds the new one.
+                                    If MyFont Is cPoint.scaledFont AndAlso sbCtrl.Font IsNot MyFont Then MyFont.Dispose()
+                                    cPoint.scaledFont = sbCtrl.Font
+                                    ctrlDict(sbCtrl) = cPoint
                                     Debug.Write(sbCtrl.Name & vbNewLine)
 
                                 End If

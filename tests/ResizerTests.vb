@@ -67,7 +67,7 @@ Public Class ResizerTests
     End Sub
 
     <Fact>
-    Public Sub TwoControlsWithOneNameBothUseTheFirstOnesEntry()
+    Public Sub TwoControlsWithOneNameEachKeepTheirOwnEntry()
         Using host = NewHost()
             Dim first = AddControl(host, "same", New Rectangle(30, 20, 60, 20))
             Dim second = AddControl(host, "same", New Rectangle(150, 100, 30, 40))
@@ -75,7 +75,7 @@ Public Class ResizerTests
             RecordAndDouble(host, New Resizer())
 
             Assert.Equal(New Rectangle(60, 40, 120, 40), first.Bounds)
-            Assert.Equal(New Rectangle(60, 40, 120, 40), second.Bounds)
+            Assert.Equal(New Rectangle(300, 200, 60, 80), second.Bounds)
         End Using
     End Sub
 
