@@ -147,19 +147,19 @@ Public Class ActiveResizerDotNet
                     Dim parentHeight = sbCtrl.Parent.Height
                     Dim parentWidth = sbCtrl.Parent.Width
                     Debug.Print(sbCtrl.Name & "--" & sbCtrl.GetType.ToString)
-                    Dim cnt As ControlInfo
-                    cnt.name = sbCtrl.Name
-                    cnt.parentName = sbCtrl.Parent.Name
-                    cnt.topOffsetPercent = Convert.ToDouble(sbCtrl.Top) / Convert.ToDouble(parentHeight)
-                    cnt.leftOffsetPercent = Convert.ToDouble(sbCtrl.Left) / Convert.ToDouble(parentWidth)
-                    cnt.heightPercent = Convert.ToDouble(sbCtrl.Height) / Convert.ToDouble(parentHeight)
-                    cnt.widthPercent = Convert.ToDouble(sbCtrl.Width) / Convert.ToDouble(parentWidth)
-                    cnt.originalFontSize = sbCtrl.Font.Size
-                    cnt.originalHeight = sbCtrl.Height
-                    cnt.originalWidth = sbCtrl.Width
-                    cnt.controlTag = sbCtrl.Tag
+                    Dim ctrlInfo As ControlInfo
+                    ctrlInfo.name = sbCtrl.Name
+                    ctrlInfo.parentName = sbCtrl.Parent.Name
+                    ctrlInfo.topOffsetPercent = Convert.ToDouble(sbCtrl.Top) / Convert.ToDouble(parentHeight)
+                    ctrlInfo.leftOffsetPercent = Convert.ToDouble(sbCtrl.Left) / Convert.ToDouble(parentWidth)
+                    ctrlInfo.heightPercent = Convert.ToDouble(sbCtrl.Height) / Convert.ToDouble(parentHeight)
+                    ctrlInfo.widthPercent = Convert.ToDouble(sbCtrl.Width) / Convert.ToDouble(parentWidth)
+                    ctrlInfo.originalFontSize = sbCtrl.Font.Size
+                    ctrlInfo.originalHeight = sbCtrl.Height
+                    ctrlInfo.originalWidth = sbCtrl.Width
+                    ctrlInfo.controlTag = sbCtrl.Tag
 
-                    ctrlDict.Add(sbCtrl, cnt)
+                    ctrlDict.Add(sbCtrl, ctrlInfo)
                 End If
             Catch ex As System.Exception
                 Debug.Print(ex.Message)
@@ -181,11 +181,11 @@ Public Class ActiveResizerDotNet
                     Dim parentHeight = sbCtrl.Parent.Height
                     Dim parentWidth = sbCtrl.Parent.Width
 
-                    Dim cPoint As ControlInfo
+                    Dim ctrlInfo As ControlInfo
                     Dim bKeyFound As Boolean = False
 
                     Try
-                        bKeyFound = ctrlDict.TryGetValue(sbCtrl, cPoint)
+                        bKeyFound = ctrlDict.TryGetValue(sbCtrl, ctrlInfo)
                         If bKeyFound Then
                             ' Tags are matched as case-insensitive substrings, so one tag can
                             ' combine flags such as "ex_top ex_font". A control without a tag is
@@ -195,16 +195,16 @@ Public Class ActiveResizerDotNet
                                 If InStr(UCase(sbCtrl.Tag), "EX_WIDTH") = 0 Then
                                     ' Size is set before the font block because the font ratio is
                                     ' computed from the new size.
-                                    sbCtrl.Width = Int(parentWidth * cPoint.widthPercent)
+                                    sbCtrl.Width = Int(parentWidth * ctrlInfo.widthPercent)
                                 End If
                                 If InStr(UCase(sbCtrl.Tag), "EX_HEIGHT") = 0 Then
-                                    sbCtrl.Height = Int(parentHeight * cPoint.heightPercent)
+                                    sbCtrl.Height = Int(parentHeight * ctrlInfo.heightPercent)
                                 End If
                                 If InStr(UCase(sbCtrl.Tag), "EX_TOP") = 0 Then
-                                    sbCtrl.Top = Int(parentHeight * cPoint.topOffsetPercent)
+                                    sbCtrl.Top = Int(parentHeight * ctrlInfo.topOffsetPercent)
                                 End If
                                 If InStr(UCase(sbCtrl.Tag), "EX_LEFT") = 0 Then
-                                    sbCtrl.Left = Int(parentWidth * cPoint.leftOffsetPercent)
+                                    sbCtrl.Left = Int(parentWidth * ctrlInfo.leftOffsetPercent)
                                 End If
                                 If InStr(UCase(sbCtrl.Tag), "EX_FONT") = 0 Then
 
@@ -212,19 +212,19 @@ Public Class ActiveResizerDotNet
                                     Dim fRatio As Single
                                     Dim wRatio As Single
                                     Dim hRatio As Single
-                                    wRatio = sbCtrl.Width / cPoint.originalWidth
-                                    hRatio = sbCtrl.Height / cPoint.originalHeight
+                                    wRatio = sbCtrl.Width / ctrlInfo.originalWidth
+                                    hRatio = sbCtrl.Height / ctrlInfo.originalHeight
                                     ' Mean of width and height growth. For example, 100x20 at 10pt
                                     ' resized to 150x30 gives 1.5 and 15pt. A zero original size
                                     ' gives a non-finite size, the Font constructor throws, and
                                     ' the empty Catch leaves the new bounds with the old font.
                                     fRatio = (wRatio + hRatio) / 2
-                                    sbCtrl.Font = New Drawing.Font(MyFont.FontFamily, cPoint.originalFontSize * fRatio, MyFont.Style)
+                                    sbCtrl.Font = New Drawing.Font(MyFont.FontFamily, ctrlInfo.originalFontSize * fRatio, MyFont.Style)
                                     ' The font the last pass made for this control is released once
                                     ' the control holds the new one.
-                                    If MyFont Is cPoint.scaledFont AndAlso sbCtrl.Font IsNot MyFont Then MyFont.Dispose()
-                                    cPoint.scaledFont = sbCtrl.Font
-                                    ctrlDict(sbCtrl) = cPoint
+                                    If MyFont Is ctrlInfo.scaledFont AndAlso sbCtrl.Font IsNot MyFont Then MyFont.Dispose()
+                                    ctrlInfo.scaledFont = sbCtrl.Font
+                                    ctrlDict(sbCtrl) = ctrlInfo
                                 End If
 
                             End If
